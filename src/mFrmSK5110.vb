@@ -321,7 +321,7 @@ Partial Public Class mFrmSK5110
             '------------------------------------------------------------------------------------------
             .CntHP.mcntHP_Init()
             .CntHP.mcntHP_NAME(0) = gHeaderTitle ' フォームタイトル(0: 画面ID+タイトル)
-            .CntHP.mcntHP_NAME(1) = gstrName     ' 会社名(1: 会社名)
+            .CntHP.mcntHP_NAME(1) = gstrIni名称  ' 会社名(1: 会社名)
             .CntHP.mcntHP_NAME(2) = gstrVER      ' バージョン(2: バージョン)
             .CntHP.mcntHP_NAME(3) = "店舗番号:"
             ' The format "####0" does no padding and still shows "0" for zero.
