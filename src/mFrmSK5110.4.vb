@@ -149,8 +149,9 @@ Partial Public Class mFrmSK5110
 			ModSK5110A_Main.glngIni担当者 = ModSK5110A_Main.gFrmプリント範囲.glngIni担当者
 				
 			' The 担当者 value is copied to the module on the line above, before the form closes.
+			' The host closes itself once ShowDialog returns in Shown; closing it here, inside the
+			' dialog's modal loop, leaves Mono's message loop running with no window.
 			ModSK5110A_Main.gFrmプリント範囲.Close()
-			Me.Close()
 				
 			Case 5 '印刷ボタン
 				
