@@ -274,6 +274,8 @@ Partial Public Class mFrmSK5110
     '---------------------------------------------------------------------------------------
     Private Sub FrmSK5110_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         Dim intWk_C As Integer
+        ' Mono still raises Shown for a form that Load closed (message 90); it is disposed by then.
+        If Me.IsDisposed Then Exit Sub
 
         With gFrmプリント範囲
             'デリゲート作成（ファンクションキー用）
