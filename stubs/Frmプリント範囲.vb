@@ -354,11 +354,8 @@ Namespace Frmプリント範囲
 
     Private Function fnc項目番号(ByVal ctl As Control) As Integer
       Dim intCd As Integer = CInt(ctl.Tag)
-      Select Case intCd
-        Case Is < 50 : Return intCd
-        Case Is < 100 : Return intCd - 50
-        Case Else : Return mint自由選択項目(Array.IndexOf(mint自由選択Got, intCd))
-      End Select
+      If TypeOf ctl Is CheckedListBox Then Return mint自由選択項目(Array.IndexOf(mint自由選択Got, intCd))
+      Return If(intCd > 50, intCd - 50, intCd)
     End Function
 
     ' Got：From = i、To = 50 + i、リスト = 42/102/103/104/105

@@ -45,6 +45,23 @@ Public Class ProgramDriver
     File.WriteAllText(SettingsFile, text.Replace("<" & name & ">" & Setting(name) & "<", "<" & name & ">" & value & "<"), ShiftJis)
   End Sub
 
+  ''' <summary>Fresh install whose screen definition (written by a first start) has field index of
+  ''' each named element set, e.g. ("Xml店舗", 2, "0001").</summary>
+  Public Shared Sub Definition(ByVal ParamArray edits() As Object)
+    FreshInstall()
+    Dim first As New ProgramDriver
+    first.WaitDialog().Press(Keys.F1).Run()
+    Dim text As String = File.ReadAllText(DefinitionFile, ShiftJis)
+    For i As Integer = 0 To edits.Length - 1 Step 3
+      Dim tag As String = "<" & CStr(edits(i)) & ">"
+      Dim start As Integer = text.IndexOf(tag) + tag.Length
+      Dim fields() As String = text.Substring(start, text.IndexOf("<", start) - start).Split(","c)
+      fields(CInt(edits(i + 1))) = CStr(edits(i + 2))
+      text = text.Substring(0, start) & String.Join(",", fields) & text.Substring(text.IndexOf("<", start))
+    Next
+    File.WriteAllText(DefinitionFile, text, ShiftJis)
+  End Sub
+
   Public Shared ReadOnly Property Dialog() As Frmプリント範囲.Frmプリント範囲
     Get
       Return ModSK5110A_Main.gFrmプリント範囲
@@ -140,7 +157,10 @@ Public Class ProgramDriver
     Dim thread As New Thread(AddressOf RunProgram)
     thread.SetApartmentState(ApartmentState.STA)
     thread.Start(timeoutSeconds)
-    thread.Join()
+    If Not thread.Join((timeoutSeconds + 15) * 1000) Then
+      thread.Abort()
+      Throw New TimeoutException("the program's thread hangs; steps left: " & mSteps.Count)
+    End If
     If mError IsNot Nothing Then Throw New Exception("step failed: " & mError.Message, mError)
   End Sub
 
@@ -156,11 +176,9 @@ Public Class ProgramDriver
                                mError = New TimeoutException("the program did not finish; steps left: " & mSteps.Count)
                              End If
                              If mError IsNot Nothing Then
-                               timer.Stop()
-                               For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList
-                                 frm.Close()
-                               Next
-                               Application.ExitThread()
+                               ' Closes the topmost window each tick; the program then ends by itself.
+                               Dim top As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible AndAlso TypeOf f IsNot mFrmSK5110)
+                               If top IsNot Nothing Then top.Close()
                                Return
                              End If
                              If mSteps.Count = 0 Then Return
@@ -172,6 +190,8 @@ Public Class ProgramDriver
                                mError = ex
                              End Try
                            End Sub
+    Dim onError As System.Threading.ThreadExceptionEventHandler = Sub(sender, e) mError = e.Exception
+    AddHandler Application.ThreadException, onError
     timer.Start()
     Try
       Application.Run(New mFrmSK5110)
@@ -180,6 +200,7 @@ Public Class ProgramDriver
     End Try
     timer.Stop()
     timer.Dispose()
+    RemoveHandler Application.ThreadException, onError
     If mError Is Nothing AndAlso mSteps.Count > 0 Then mError = New Exception("the program ended with steps left: " & mSteps.Count)
   End Sub
 
