@@ -210,6 +210,8 @@ Partial Public Class mFrmSK5110
         ' Must run before Shown, which reads the header title from gudt項目Data(0) and the
         ' processing type from gudtCommandData(1).
         subXml_画面定義_Read()
+        ' An unreadable definition closed the form, and FormClosed has released the shared objects.
+        If Me.IsDisposed Then Exit Sub
 
         ' The table is cleared first so that only the company key in row 0 drives the lookup. 期首
         ' and 締日 are read back from row 0 before the date manager needs them.
