@@ -15,7 +15,7 @@ Public Class ProgramDriver
 
   ''' <summary>Texts of the message boxes that were answered, in order.</summary>
   Public ReadOnly Messages As New List(Of String)
-  ''' <summary>Footer messages, each time it changed.</summary>
+  ''' <summary>Messages the footer showed, in order.</summary>
   Public ReadOnly FooterMessages As New List(Of String)
   Private ReadOnly mSteps As New List(Of Func(Of Boolean))
   Private mError As Exception
@@ -167,10 +167,13 @@ Public Class ProgramDriver
   Private Sub RunProgram(ByVal timeoutSeconds As Object)
     GetType(mFrmSK5110).Assembly.GetType("SK5110.ModSK5110A_Main").TypeInitializer.Invoke(Nothing, Nothing)
     Dim started As Date = Now
+    Dim watching As Boolean = False
     Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
     AddHandler timer.Tick, Sub()
-                             If Dialog IsNot Nothing AndAlso (FooterMessages.Count = 0 OrElse FooterMessages.Last <> Dialog.CntFP.mcntFPstrMsg) Then
-                               FooterMessages.Add(Dialog.CntFP.mcntFPstrMsg)
+                             If Dialog IsNot Nothing AndAlso Not watching Then
+                               watching = True
+                               Dim label As Label = Dialog.CntFP.mlblMsg
+                               AddHandler label.TextChanged, Sub() If label.Text <> "" Then FooterMessages.Add(label.Text)
                              End If
                              If mError Is Nothing AndAlso (Now - started).TotalSeconds > CInt(timeoutSeconds) Then
                                mError = New TimeoutException("the program did not finish; steps left: " & mSteps.Count)
