@@ -25,7 +25,7 @@ Public Class rptSK5110
             Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "  (" & gstrPGMID & ")", _
             "仕入期間 " & gFrmプリント範囲.txt年月日２From.Text & " ～ " & gFrmプリント範囲.txt年月日２To.Text & _
                 "    印刷日 " & Format(Now, "yyyy/MM/dd") & "    " & PageNumber & " 頁", _
-            fncLeft(gudt帳票ヘッダー項目Data(3).mstrHeaderNm1, 8) & gudt帳票ヘッダー項目Data(3).mstrHeaderNm2, _
+            fncLeft(gudt帳票ヘッダー項目Data(3).mstrHeaderNm1, 10) & gudt帳票ヘッダー項目Data(3).mstrHeaderNm2, _
             strCaption, _
             New String("-"c, 104)}
     End Function
@@ -34,7 +34,7 @@ Public Class rptSK5110
     Public Overrides Function Detail(ByVal row As DataRow) As String()
         Dim lstLine As New List(Of String)
         Dim intBUMON As Integer = CInt(row.Item("BUMON"))
-        lstLine.Add(fncLeft(If(intBUMON = 99999, "", CStr(intBUMON)), 8) & CStr(row.Item("NAME")))
+        lstLine.Add(fncLeft(If(intBUMON = 99999, "", CStr(intBUMON)), 10) & CStr(row.Item("NAME")))
         For intJ As Integer = 1 To 10
             Dim strNo As String = Format(intJ - 1, "0")
             Dim decUKEI As Decimal = CDec(row.Item("UKEI" & strNo))
