@@ -3,40 +3,20 @@ Imports SK5110
 ''' <summary>Issue "Aggregation and CSV": F8 and its error paths, from the program's start.</summary>
 <Collection("program")>
 Public Class CsvTests
-  Implements IDisposable
-
-  Private ReadOnly mFolder As String = Path.Combine(Path.GetTempPath(), "sk5110-csv")
-  Private ReadOnly mFile As String = Path.Combine(mFolder, "ﾙｰﾃｨﾝｸﾞ別仕入実績表_SK5110.csv")
+  Inherits OutputTests
 
   Public Sub New()
-    If Directory.Exists(mFolder) Then Directory.Delete(mFolder, True)
-    Directory.CreateDirectory(mFolder)
-    ProgramDriver.FreshInstall()
-    ProgramDriver.SetSetting("XmlCSV_WRITE_PATHLast", mFolder)
-    clsCommDB.clsCommDB.mstrTestFileAnswer = "*"
+    MyBase.New("sk5110-csv", "XmlCSV_WRITE_PATHLast")
   End Sub
 
-  Public Sub Dispose() Implements IDisposable.Dispose
-    clsCommDB.clsCommDB.mstrTestFileAnswer = Nothing
-  End Sub
-
-  Private Shared ReadOnly Property D() As Frmプリント範囲.Frmプリント範囲
+  Private ReadOnly Property mFile() As String
     Get
-      Return ProgramDriver.Dialog
+      Return Path.Combine(mFolder, "ﾙｰﾃｨﾝｸﾞ別仕入実績表_SK5110.csv")
     End Get
   End Property
 
-  ''' <summary>Enters the period, ticks stores (list indexes), presses F8 and F1.</summary>
   Private Shared Function CsvRun(ByVal periodFrom As String, ByVal periodTo As String, ByVal ParamArray stores() As Integer) As ProgramDriver
-    Dim run As New ProgramDriver
-    run.WaitDialog().Focus(Function() D.lst店舗).Do_(Sub()
-                                                       For Each i As Integer In stores
-                                                         D.lst店舗.SetItemChecked(i, True)
-                                                       Next
-                                                     End Sub) _
-      .Focus(Function() D.txt年月日２From).Do_(Sub() D.txt年月日２From.Text = periodFrom).Press(Keys.Tab) _
-      .Do_(Sub() D.txt年月日２To.Text = periodTo).Press(Keys.Tab).Press(Keys.F8)
-    Return run
+    Return PeriodRun(Keys.F8, periodFrom, periodTo, stores)
   End Function
 
   Private Function Lines() As String()

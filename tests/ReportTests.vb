@@ -3,34 +3,20 @@ Imports SK5110
 ''' <summary>Issue "Report": F5 preview, F6 print and F7 PDF, from the program's start.</summary>
 <Collection("program")>
 Public Class ReportTests
-  Implements IDisposable
-
-  Private ReadOnly mFolder As String = Path.Combine(Path.GetTempPath(), "sk5110-pdf")
-  Private ReadOnly mFile As String = Path.Combine(mFolder, "ﾙｰﾃｨﾝｸﾞ別仕入実績表_SK5110.PDF")
+  Inherits OutputTests
 
   Public Sub New()
-    If Directory.Exists(mFolder) Then Directory.Delete(mFolder, True)
-    Directory.CreateDirectory(mFolder)
-    ProgramDriver.FreshInstall()
-    ProgramDriver.SetSetting("XmlPDF_PATH", mFolder)
-    clsCommDB.clsCommDB.mstrTestFileAnswer = "*"
+    MyBase.New("sk5110-pdf", "XmlPDF_PATH")
   End Sub
 
-  Public Sub Dispose() Implements IDisposable.Dispose
-    clsCommDB.clsCommDB.mstrTestFileAnswer = Nothing
-  End Sub
-
-  Private Shared ReadOnly Property D() As Frmプリント範囲.Frmプリント範囲
+  Private ReadOnly Property mFile() As String
     Get
-      Return ProgramDriver.Dialog
+      Return Path.Combine(mFolder, "ﾙｰﾃｨﾝｸﾞ別仕入実績表_SK5110.PDF")
     End Get
   End Property
 
-  ''' <summary>Enters the period and presses the key.</summary>
   Private Shared Function KeyRun(ByVal key As Keys, Optional ByVal periodFrom As String = "2026/12/01") As ProgramDriver
-    Dim run As New ProgramDriver
-    Return run.WaitDialog().Focus(Function() D.txt年月日２From).Do_(Sub() D.txt年月日２From.Text = periodFrom).Press(Keys.Tab) _
-      .Do_(Sub() D.txt年月日２To.Text = "2026/12/31").Press(Keys.Tab).Press(key)
+    Return PeriodRun(key, periodFrom, "2026/12/31")
   End Function
 
   <Fact>
