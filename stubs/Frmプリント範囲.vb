@@ -410,12 +410,10 @@ Namespace Frmプリント範囲
     End Function
 
     Private Function fnc部門名称(ByVal intBUMON As Integer) As String
-      Using cmd As New NpgsqlCommand("SELECT NM FROM BUMON WHERE KAISYA = @k AND BUMON = @b", mcnnMate)
-        cmd.Parameters.AddWithValue("k", fnc会社())
-        cmd.Parameters.AddWithValue("b", intBUMON)
-        Dim objNm As Object = cmd.ExecuteScalar()
-        Return If(objNm Is Nothing, "", CStr(objNm).Trim)
-      End Using
+      Dim objBumon As New cls共通処理.cls部門 With {.mcnnMate = mcnnMate}
+      objBumon.mudtBUMON(0).mintKAISYA = fnc会社()
+      objBumon.mudtBUMON(0).mintBUMON = intBUMON
+      Return If(objBumon.fnc部門_get(), Trim(objBumon.mudtBUMON(0).mstrNM), "")
     End Function
 
     'マスターからリストを作る（コード順、未選択）
