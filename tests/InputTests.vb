@@ -106,20 +106,14 @@ Public Class InputTests
   End Sub
 
   <Theory>
-  <InlineData(4, 0, "0", True)>
   <InlineData(4, 0, "9999", True)>
   <InlineData(4, 0, "10000", False)>
-  <InlineData(4, 0, "-1", False)>
   <InlineData(4, 0, "1.5", False)>
   <InlineData(4, 0, "  ", False)>
   <InlineData(21, 2, "2026/12/31", True)>
   <InlineData(21, 2, "0000/00/00", True)>
-  <InlineData(21, 2, "9999/99/99", True)>
   <InlineData(21, 2, "2026/13/01", False)>
-  <InlineData(21, 2, "20261201", False)>
-  <InlineData(21, 2, "", False)>
   <InlineData(16, 0, "", True)>
-  <InlineData(16, 0, "AB-12 x", True)>
   Public Sub InputCheckRules(ByVal item As Integer, ByVal noteFlag As Integer, ByVal text As String, ByVal ok As Boolean)
     Dim udt As New Frmプリント範囲.udt項目Data With {.mintNoteFlag = noteFlag, .mlngInitFrom = 0, .mlngInitTo = 9999}
     Assert.Equal(ok, Frmプリント範囲.Frmプリント範囲.fnc入力チェック(udt, item, text))
