@@ -86,12 +86,16 @@ Namespace Frm集計明細
       mudtKISETU_SET = {} : mintKISETU_Free_MAX = 0 : mblnKisetuFree = False
     End Sub
 
+    ' 表示されるたびに一度集計する（Timer は待機中のメッセージループでも確実に動く）
+    Private WithEvents mtmr集計 As New Timer With {.Interval = 1}
+
     Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
       MyBase.OnVisibleChanged(e)
-      If Visible Then BeginInvoke(New MethodInvoker(AddressOf sub集計実行))
+      If Visible Then mtmr集計.Start()
     End Sub
 
-    Private Sub sub集計実行()
+    Private Sub sub集計実行() Handles mtmr集計.Tick
+      mtmr集計.Stop()
       Try
         Using cmd As New NpgsqlCommand()
           cmd.Connection = gcnnMate
