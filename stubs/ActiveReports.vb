@@ -77,6 +77,7 @@ Namespace ActiveReports
           lstText.Add(New String("-"c, 20) & " " & (i + 1) & " / " & value.Pages.Count & " " & New String("-"c, 20))
         Next
         mtxtPages.Text = String.Join(vbCrLf, lstText)
+        mtxtPages.Select(0, 0)
       End Set
     End Property
   End Class
