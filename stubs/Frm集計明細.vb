@@ -25,7 +25,7 @@ Namespace Frm集計明細
     Inherits Form
 
     ' gPara基本 の番号 → JISSEKI の列
-    Public Shared ReadOnly mstr列名() As String = {"", "HIZUKE", "", "TENPO", "DBNRI", "BUNRI", "BUMON", "SIIRE", "MAKER", "CLASS", _
+    Private Shared ReadOnly mstr列名() As String = {"", "HIZUKE", "", "TENPO", "DBNRI", "BUNRI", "BUMON", "SIIRE", "MAKER", "CLASS", _
       "SYOHIN", "TANTO", "TOKUI", "", "", "REPORT", "", "", "", "ITAKU", "REGI", "", "", "", "", "", "HINBAN", "COLOR", "SIZE", _
       "KISETU", "HINKUBN", "", "", "", "", "TOUNYU"}
 
