@@ -20,14 +20,13 @@ Public Class ProgramDriver
   Private ReadOnly mSteps As New List(Of Func(Of Boolean))
   Private mError As Exception
 
-  ''' <summary>Puts the shipped settings in the program's folder; the screen definition is removed
-  ''' unless keepDefinition.</summary>
-  Public Shared Sub FreshInstall(Optional ByVal keepDefinition As Boolean = False)
+  ''' <summary>Puts the shipped settings in the program's folder and removes the screen definition.</summary>
+  Public Shared Sub FreshInstall()
     Directory.CreateDirectory(IniDir)
     If Path.GetFullPath(IniDir) <> Path.GetFullPath(Path.Combine(TestDir, "INI")) Then
       File.Copy(Path.Combine(TestDir, "INI", "MATE.xml"), SettingsFile, True)
     End If
-    If Not keepDefinition AndAlso File.Exists(DefinitionFile) Then File.Delete(DefinitionFile)
+    If File.Exists(DefinitionFile) Then File.Delete(DefinitionFile)
   End Sub
 
   Public Shared Function Settings() As String
