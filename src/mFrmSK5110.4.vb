@@ -714,12 +714,12 @@ Partial Public Class mFrmSK5110
                     dRankT_B = dRankT_B + 1
 
                     If dRankT_B < dRankY_C - dRankY_B Then '上段
-                        rowRankSEL.Item("Y_RANKU") = 1
+                        rowRankSEL.Item("Y_RANKU") = 3
                     Else
                         If dRankT_B < dRankY_C - dRankY_A Then '中段
                             rowRankSEL.Item("Y_RANKU") = 2
                         Else '下段
-                            rowRankSEL.Item("Y_RANKU") = 3
+                            rowRankSEL.Item("Y_RANKU") = 1
                         End If
                     End If
                 Else

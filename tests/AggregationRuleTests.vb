@@ -103,4 +103,23 @@ Public Class AggregationRuleTests
     End Using
   End Sub
 
+  <Fact>
+  Public Sub RateKeyRanksUpperRowsAlikeInBothDirections()
+    Dim table As New DataTable
+    For Each name As String In {"A_RITU", "A_KIN", "T_RANKU", "Y_RANKU"}
+      table.Columns.Add(name, GetType(Decimal))
+    Next
+    For Each ritu As Decimal In {10D, 50D, 30D, 40D, 20D}
+      table.Rows.Add(ritu, ritu, -1D, -1D)
+    Next
+    ModSK5110A_Main.gdtbMain = table
+    ModSK5110A_Main.gintRbn1_Type = 7 : ModSK5110A_Main.gintRbn3_Type = 7
+    ModSK5110A_Main.gdecTA_ritu = 5 : ModSK5110A_Main.gintRank_A = 20 : ModSK5110A_Main.gintRank_B = 60
+    Invoke("subたてランク処理")
+    Invoke("subよこランク処理")
+    ' Limits 5 - 3 and 5 - 1 on the row count: the highest rate is upper (3), the lowest two are lower (1)
+    Dim ranks = ModSK5110A_Main.gdtbMain.Rows.Cast(Of DataRow).Select(Function(r) r("A_RITU") & ":" & r("T_RANKU") & "," & r("Y_RANKU"))
+    Assert.Equal({"50:3,3", "40:2,2", "30:2,2", "20:1,1", "10:1,1"}, ranks)
+  End Sub
+
 End Class
