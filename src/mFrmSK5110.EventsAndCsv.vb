@@ -143,7 +143,7 @@ Partial Public Class mFrmSK5110
         With gFrmプリント範囲
             .CntHP.mcntHP_NAME(0) = gHeaderTitle
             .CntHP.mcntHP_Disp()
-            CType(.txt店舗From, Control).Focus()
+            .txt店舗From.Focus()
 
         End With
 
@@ -159,11 +159,11 @@ Partial Public Class mFrmSK5110
             .Fnc年月範囲取得()
             ' The first date pair is filled with "0000/00/00" and "9999/99/99", the widest
             ' possible range.
-            CType(gFrmプリント範囲.txt年月日From, TextBox).Text = "0000/00/00"
+            gFrmプリント範囲.txt年月日From.Text = "0000/00/00"
             ' A yyyymmdd integer such as 20230415 is shown as "2023/04/15".
-            CType(gFrmプリント範囲.txt年月日２From, TextBox).Text = Format(.mintStart月日付, "0000/00/00")
-            CType(gFrmプリント範囲.txt年月日To, TextBox).Text = "9999/99/99"
-            CType(gFrmプリント範囲.txt年月日２To, TextBox).Text = Format(.mintEnd月日付, "0000/00/00")
+            gFrmプリント範囲.txt年月日２From.Text = Format(.mintStart月日付, "0000/00/00")
+            gFrmプリント範囲.txt年月日To.Text = "9999/99/99"
+            gFrmプリント範囲.txt年月日２To.Text = Format(.mintEnd月日付, "0000/00/00")
 
         End With
 
@@ -172,12 +172,12 @@ Partial Public Class mFrmSK5110
             ' field.
             If gintIni処理店舗 = 99999 Then
                 If .gudt項目Data(1).mintFlag = 1 Then
-                    CType(.txt店舗From, Control).Focus()
+                    .txt店舗From.Focus()
                 Else
-                    CType(.txt年月日２From, Control).Focus()
+                    .txt年月日２From.Focus()
                 End If
             Else
-                CType(.txt店舗From, Control).Focus()
+                .txt店舗From.Focus()
             End If
         End With
 
@@ -312,7 +312,7 @@ Partial Public Class mFrmSK5110
                         .Sub季節自由選択()
                         mblnkisetFree_Get105 = True
                         ' After the season setup, focus moves on to the second date From field.
-                        CType(.txt年月日２From, Control).Focus()
+                        .txt年月日２From.Focus()
                 End Select
             End With
         End If
@@ -321,8 +321,6 @@ Partial Public Class mFrmSK5110
 
     'ＣＳＶ書込終了処理
     Private Sub subＣＳＶ書出処理()
-        Dim intRtn As Integer
-        Dim strFilePath As String
         Dim intStatus As Integer
 
         With gobjCommDB
@@ -351,7 +349,6 @@ Partial Public Class mFrmSK5110
         gobjCommDB.mstrCSV_Write_Filter = "CSVファイル(*.csv)|*.CSV"
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".CSV"
         gobjCommDB.pfcCSV_Write_Main()
-        strFilePath = gobjCommDB.mstrCSV_Write_File_Name
         intStatus = gobjCommDB.mintCSV_Write_Status
         ' Status 0 goes on to write. Statuses 1 and 2 each show their own message, and any other
         ' status shows message 20.
@@ -518,39 +515,17 @@ Partial Public Class mFrmSK5110
         Dim intKensu As Integer
         Dim intCount As Integer           '読込件数用
         Dim WW_DR As DataRow       '読込用データレコード
-        Dim strOneValue As String '項目名設定用
         Dim strOneItem As String  '一行設定用
         Dim intJ As Integer '制御用
-        Dim strWork1 As String
-        Dim rtnSub1 As String
-        Dim rtnSub2 As String
-        Dim rtnSub3 As String
-        Dim rtnSub4 As String
-        Dim rtnSub5 As String
-        Dim rtnSub6 As String
-        Dim rtnSub7 As String
-        Dim rtnSub8 As String
-        Dim rtnSub9 As String
-        Dim rtnSub10 As String
+        Dim strKOSU As String
         intKensu = gdtbMain.Rows.Count    '件数確認用
         intCount = 0
         intJ = 0
-        rtnSub1 = ""
-        rtnSub2 = ""
-        rtnSub3 = ""
-        rtnSub4 = ""
-        rtnSub5 = ""
-        rtnSub6 = ""
-        rtnSub7 = ""
-        rtnSub8 = ""
-        rtnSub9 = ""
-        rtnSub10 = ""
-        strOneValue = ""
+        strKOSU = ""
         Dim strUKEI As String
         Dim strReUKEI As String
         strReUKEI = ""
         strUKEI = ""
-        strWork1 = ""
         With gFrmプリント範囲
             ' The progress maximum is the last row index. With no rows it becomes -1, the loop
             ' does not run, and the function returns True with only the heading lines written.
@@ -573,15 +548,14 @@ Partial Public Class mFrmSK5110
                     ' Columns are suffixed 0 to 9 while intJ runs 1 to 10. For example, intJ = 3
                     ' reads UKEI2, KOSU2 and ReUKEI2.
                     For intJ = 1 To 10
-                        rtnSub1 = "KOSU" & Format(intJ - 1, "0")
+                        strKOSU = "KOSU" & Format(intJ - 1, "0")
                         strUKEI = "UKEI" & Format(intJ - 1, "0")
                         strReUKEI = "ReUKEI" & Format(intJ - 1, "0")
-                        rtnSub10 = "KATA" & Format(intJ - 1, "0")
                         strOneItem = strOneItem & Format(CDec(WW_DR.Item(strUKEI)), "0") & ","
                         strOneItem = strOneItem & FncBUNRI_Ritu(1, CInt(WW_DR.Item("DBNRI")), 99999, CDec(WW_DR.Item(strUKEI))) & ","
                         strOneItem = strOneItem & FncBUNRI_Ritu(intJ, CInt(WW_DR.Item("DBNRI")), CInt(WW_DR.Item("BUNRI")), CDec(WW_DR.Item(strUKEI))) & ","
                         strOneItem = strOneItem & ","
-                        strOneItem = strOneItem & Format(CDec(WW_DR.Item(rtnSub1)), "0") & ","
+                        strOneItem = strOneItem & Format(CDec(WW_DR.Item(strKOSU)), "0") & ","
                         strOneItem = strOneItem & Format(CDec(WW_DR.Item(strReUKEI)), "0") & ","
                         ' The share is left blank when UKEI0 or this category's UKEI is zero or
                         ' negative, so there is never a division by zero and never a negative
@@ -594,10 +568,10 @@ Partial Public Class mFrmSK5110
                         End If
                         ' Sales per unit is rounded to a whole number and left blank when either
                         ' value is not positive. For example, 1000 / 3 gives "333".
-                        If CDec(WW_DR.Item(strUKEI)) <= 0 Or CDec(WW_DR.Item(rtnSub1)) <= 0 Then
+                        If CDec(WW_DR.Item(strUKEI)) <= 0 Or CDec(WW_DR.Item(strKOSU)) <= 0 Then
                             strOneItem = strOneItem & ","
                         Else
-                            strOneItem = strOneItem & Format(CDec(WW_DR.Item(strUKEI)) / CDec(WW_DR.Item(rtnSub1)), "0") & ","
+                            strOneItem = strOneItem & Format(CDec(WW_DR.Item(strUKEI)) / CDec(WW_DR.Item(strKOSU)), "0") & ","
                         End If
                         ' ReUKEI is divided by UKEI and multiplied by 100, with one decimal and no
                         ' percent sign. For example, 1200 / 1000 gives "120.0". The cell is blank
@@ -643,7 +617,6 @@ Partial Public Class mFrmSK5110
 
         Dim intKENSUf As Integer      '件数カウント
         Dim intKENSU As Integer
-        Dim WW_DR As DataRow          'データレコード
 
         'データ取得処理
 

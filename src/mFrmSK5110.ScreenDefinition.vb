@@ -221,58 +221,57 @@ Partial Public Class mFrmSK5110
     ''' coordinate makes CInt or CBool throw.
     ''' </summary>
     Private Sub subチェックボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim i As Integer = intI
-        gudtチェックボックス項目Data(i).mintFlag = CInt(strData(1))
+        gudtチェックボックス項目Data(intI).mintFlag = CInt(strData(1))
         ' The group caption is kept as stored, padding included. Only the per-box captions below
         ' are trimmed.
-        gudtチェックボックス項目Data(i).mstrGbxNm = strData(2)
-        gudtチェックボックス項目Data(i).mintLocationX = CInt(strData(3))
-        gudtチェックボックス項目Data(i).mintLocationY = CInt(strData(4))
-        gudtチェックボックス項目Data(i).mintSizeWidth = CInt(strData(5))
-        gudtチェックボックス項目Data(i).mintSizeHeight = CInt(strData(6))
+        gudtチェックボックス項目Data(intI).mstrGbxNm = strData(2)
+        gudtチェックボックス項目Data(intI).mintLocationX = CInt(strData(3))
+        gudtチェックボックス項目Data(intI).mintLocationY = CInt(strData(4))
+        gudtチェックボックス項目Data(intI).mintSizeWidth = CInt(strData(5))
+        gudtチェックボックス項目Data(intI).mintSizeHeight = CInt(strData(6))
 
         ' CBool of a numeric string is False only for zero, so "1" gives True. Example from
         ' Xmlチェック1: parts 7 to 10 are "1", "152", "024", "個別店舗", giving box 1 at (152, 24) with
         ' the caption 個別店舗.
-        gudtチェックボックス項目Data(i).mblnchkNm1Flag = CBool(strData(7))
-        gudtチェックボックス項目Data(i).mintchkNm1_X = CInt(strData(8))
-        gudtチェックボックス項目Data(i).mintchkNm1_Y = CInt(strData(9))
-        gudtチェックボックス項目Data(i).mstrchkNm1 = strData(10).Trim
+        gudtチェックボックス項目Data(intI).mblnchkNm1Flag = CBool(strData(7))
+        gudtチェックボックス項目Data(intI).mintchkNm1_X = CInt(strData(8))
+        gudtチェックボックス項目Data(intI).mintchkNm1_Y = CInt(strData(9))
+        gudtチェックボックス項目Data(intI).mstrchkNm1 = strData(10).Trim
 
-        gudtチェックボックス項目Data(i).mblnchkNm2Flag = CBool(strData(11))
-        gudtチェックボックス項目Data(i).mintchkNm2_X = CInt(strData(12))
-        gudtチェックボックス項目Data(i).mintchkNm2_Y = CInt(strData(13))
-        gudtチェックボックス項目Data(i).mstrchkNm2 = strData(14).Trim
+        gudtチェックボックス項目Data(intI).mblnchkNm2Flag = CBool(strData(11))
+        gudtチェックボックス項目Data(intI).mintchkNm2_X = CInt(strData(12))
+        gudtチェックボックス項目Data(intI).mintchkNm2_Y = CInt(strData(13))
+        gudtチェックボックス項目Data(intI).mstrchkNm2 = strData(14).Trim
 
-        gudtチェックボックス項目Data(i).mblnchkNm3Flag = CBool(strData(15))
-        gudtチェックボックス項目Data(i).mintchkNm3_X = CInt(strData(16))
-        gudtチェックボックス項目Data(i).mintchkNm3_Y = CInt(strData(17))
-        gudtチェックボックス項目Data(i).mstrchkNm3 = strData(18).Trim
+        gudtチェックボックス項目Data(intI).mblnchkNm3Flag = CBool(strData(15))
+        gudtチェックボックス項目Data(intI).mintchkNm3_X = CInt(strData(16))
+        gudtチェックボックス項目Data(intI).mintchkNm3_Y = CInt(strData(17))
+        gudtチェックボックス項目Data(intI).mstrchkNm3 = strData(18).Trim
 
-        gudtチェックボックス項目Data(i).mblnchkNm4Flag = CBool(strData(19))
-        gudtチェックボックス項目Data(i).mintchkNm4_X = CInt(strData(20))
-        gudtチェックボックス項目Data(i).mintchkNm4_Y = CInt(strData(21))
-        gudtチェックボックス項目Data(i).mstrchkNm4 = strData(22).Trim
+        gudtチェックボックス項目Data(intI).mblnchkNm4Flag = CBool(strData(19))
+        gudtチェックボックス項目Data(intI).mintchkNm4_X = CInt(strData(20))
+        gudtチェックボックス項目Data(intI).mintchkNm4_Y = CInt(strData(21))
+        gudtチェックボックス項目Data(intI).mstrchkNm4 = strData(22).Trim
 
-        gudtチェックボックス項目Data(i).mblnchkNm5Flag = CBool(strData(23))
-        gudtチェックボックス項目Data(i).mintchkNm5_X = CInt(strData(24))
-        gudtチェックボックス項目Data(i).mintchkNm5_Y = CInt(strData(25))
-        gudtチェックボックス項目Data(i).mstrchkNm5 = strData(26).Trim
+        gudtチェックボックス項目Data(intI).mblnchkNm5Flag = CBool(strData(23))
+        gudtチェックボックス項目Data(intI).mintchkNm5_X = CInt(strData(24))
+        gudtチェックボックス項目Data(intI).mintchkNm5_Y = CInt(strData(25))
+        gudtチェックボックス項目Data(intI).mstrchkNm5 = strData(26).Trim
 
-        gudtチェックボックス項目Data(i).mblnchkNm6Flag = CBool(strData(27))
-        gudtチェックボックス項目Data(i).mintchkNm6_X = CInt(strData(28))
-        gudtチェックボックス項目Data(i).mintchkNm6_Y = CInt(strData(29))
-        gudtチェックボックス項目Data(i).mstrchkNm6 = strData(30).Trim
+        gudtチェックボックス項目Data(intI).mblnchkNm6Flag = CBool(strData(27))
+        gudtチェックボックス項目Data(intI).mintchkNm6_X = CInt(strData(28))
+        gudtチェックボックス項目Data(intI).mintchkNm6_Y = CInt(strData(29))
+        gudtチェックボックス項目Data(intI).mstrchkNm6 = strData(30).Trim
 
-        gudtチェックボックス項目Data(i).mblnchkNm7Flag = CBool(strData(31))
-        gudtチェックボックス項目Data(i).mintchkNm7_X = CInt(strData(32))
-        gudtチェックボックス項目Data(i).mintchkNm7_Y = CInt(strData(33))
-        gudtチェックボックス項目Data(i).mstrchkNm7 = strData(34).Trim
+        gudtチェックボックス項目Data(intI).mblnchkNm7Flag = CBool(strData(31))
+        gudtチェックボックス項目Data(intI).mintchkNm7_X = CInt(strData(32))
+        gudtチェックボックス項目Data(intI).mintchkNm7_Y = CInt(strData(33))
+        gudtチェックボックス項目Data(intI).mstrchkNm7 = strData(34).Trim
 
-        gudtチェックボックス項目Data(i).mblnchkNm8Flag = CBool(strData(35))
-        gudtチェックボックス項目Data(i).mintchkNm8_X = CInt(strData(36))
-        gudtチェックボックス項目Data(i).mintchkNm8_Y = CInt(strData(37))
-        gudtチェックボックス項目Data(i).mstrchkNm8 = strData(38).Trim
+        gudtチェックボックス項目Data(intI).mblnchkNm8Flag = CBool(strData(35))
+        gudtチェックボックス項目Data(intI).mintchkNm8_X = CInt(strData(36))
+        gudtチェックボックス項目Data(intI).mintchkNm8_Y = CInt(strData(37))
+        gudtチェックボックス項目Data(intI).mstrchkNm8 = strData(38).Trim
 
     End Sub
     ''' <summary>
@@ -280,54 +279,53 @@ Partial Public Class mFrmSK5110
     ''' carry leading spaces, as the defaults do, because it is never read.
     ''' </summary>
     Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim i As Integer = intI
-        gudtラジオボックス項目Data(i).mintFlag = CInt(strData(1))
-        gudtラジオボックス項目Data(i).mstrGbxNm = strData(2)
-        gudtラジオボックス項目Data(i).mintLocationX = CInt(strData(3))
-        gudtラジオボックス項目Data(i).mintLocationY = CInt(strData(4))
-        gudtラジオボックス項目Data(i).mintSizeWidth = CInt(strData(5))
-        gudtラジオボックス項目Data(i).mintSizeHeight = CInt(strData(6))
+        gudtラジオボックス項目Data(intI).mintFlag = CInt(strData(1))
+        gudtラジオボックス項目Data(intI).mstrGbxNm = strData(2)
+        gudtラジオボックス項目Data(intI).mintLocationX = CInt(strData(3))
+        gudtラジオボックス項目Data(intI).mintLocationY = CInt(strData(4))
+        gudtラジオボックス項目Data(intI).mintSizeWidth = CInt(strData(5))
+        gudtラジオボックス項目Data(intI).mintSizeHeight = CInt(strData(6))
 
-        gudtラジオボックス項目Data(i).mblnchkNm1Flag = CBool(strData(7))
-        gudtラジオボックス項目Data(i).mintchkNm1_X = CInt(strData(8))
-        gudtラジオボックス項目Data(i).mintchkNm1_Y = CInt(strData(9))
-        gudtラジオボックス項目Data(i).mstrchkNm1 = strData(10).Trim
+        gudtラジオボックス項目Data(intI).mblnchkNm1Flag = CBool(strData(7))
+        gudtラジオボックス項目Data(intI).mintchkNm1_X = CInt(strData(8))
+        gudtラジオボックス項目Data(intI).mintchkNm1_Y = CInt(strData(9))
+        gudtラジオボックス項目Data(intI).mstrchkNm1 = strData(10).Trim
 
-        gudtラジオボックス項目Data(i).mblnchkNm2Flag = CBool(strData(11))
-        gudtラジオボックス項目Data(i).mintchkNm2_X = CInt(strData(12))
-        gudtラジオボックス項目Data(i).mintchkNm2_Y = CInt(strData(13))
-        gudtラジオボックス項目Data(i).mstrchkNm2 = strData(14).Trim
+        gudtラジオボックス項目Data(intI).mblnchkNm2Flag = CBool(strData(11))
+        gudtラジオボックス項目Data(intI).mintchkNm2_X = CInt(strData(12))
+        gudtラジオボックス項目Data(intI).mintchkNm2_Y = CInt(strData(13))
+        gudtラジオボックス項目Data(intI).mstrchkNm2 = strData(14).Trim
 
-        gudtラジオボックス項目Data(i).mblnchkNm3Flag = CBool(strData(15))
-        gudtラジオボックス項目Data(i).mintchkNm3_X = CInt(strData(16))
-        gudtラジオボックス項目Data(i).mintchkNm3_Y = CInt(strData(17))
-        gudtラジオボックス項目Data(i).mstrchkNm3 = strData(18).Trim
+        gudtラジオボックス項目Data(intI).mblnchkNm3Flag = CBool(strData(15))
+        gudtラジオボックス項目Data(intI).mintchkNm3_X = CInt(strData(16))
+        gudtラジオボックス項目Data(intI).mintchkNm3_Y = CInt(strData(17))
+        gudtラジオボックス項目Data(intI).mstrchkNm3 = strData(18).Trim
 
-        gudtラジオボックス項目Data(i).mblnchkNm4Flag = CBool(strData(19))
-        gudtラジオボックス項目Data(i).mintchkNm4_X = CInt(strData(20))
-        gudtラジオボックス項目Data(i).mintchkNm4_Y = CInt(strData(21))
-        gudtラジオボックス項目Data(i).mstrchkNm4 = strData(22).Trim
+        gudtラジオボックス項目Data(intI).mblnchkNm4Flag = CBool(strData(19))
+        gudtラジオボックス項目Data(intI).mintchkNm4_X = CInt(strData(20))
+        gudtラジオボックス項目Data(intI).mintchkNm4_Y = CInt(strData(21))
+        gudtラジオボックス項目Data(intI).mstrchkNm4 = strData(22).Trim
 
-        gudtラジオボックス項目Data(i).mblnchkNm5Flag = CBool(strData(23))
-        gudtラジオボックス項目Data(i).mintchkNm5_X = CInt(strData(24))
-        gudtラジオボックス項目Data(i).mintchkNm5_Y = CInt(strData(25))
-        gudtラジオボックス項目Data(i).mstrchkNm5 = strData(26).Trim
+        gudtラジオボックス項目Data(intI).mblnchkNm5Flag = CBool(strData(23))
+        gudtラジオボックス項目Data(intI).mintchkNm5_X = CInt(strData(24))
+        gudtラジオボックス項目Data(intI).mintchkNm5_Y = CInt(strData(25))
+        gudtラジオボックス項目Data(intI).mstrchkNm5 = strData(26).Trim
 
-        gudtラジオボックス項目Data(i).mblnchkNm6Flag = CBool(strData(27))
-        gudtラジオボックス項目Data(i).mintchkNm6_X = CInt(strData(28))
-        gudtラジオボックス項目Data(i).mintchkNm6_Y = CInt(strData(29))
-        gudtラジオボックス項目Data(i).mstrchkNm6 = strData(30).Trim
+        gudtラジオボックス項目Data(intI).mblnchkNm6Flag = CBool(strData(27))
+        gudtラジオボックス項目Data(intI).mintchkNm6_X = CInt(strData(28))
+        gudtラジオボックス項目Data(intI).mintchkNm6_Y = CInt(strData(29))
+        gudtラジオボックス項目Data(intI).mstrchkNm6 = strData(30).Trim
 
-        gudtラジオボックス項目Data(i).mblnchkNm7Flag = CBool(strData(31))
-        gudtラジオボックス項目Data(i).mintchkNm7_X = CInt(strData(32))
-        gudtラジオボックス項目Data(i).mintchkNm7_Y = CInt(strData(33))
-        gudtラジオボックス項目Data(i).mstrchkNm7 = strData(34).Trim
+        gudtラジオボックス項目Data(intI).mblnchkNm7Flag = CBool(strData(31))
+        gudtラジオボックス項目Data(intI).mintchkNm7_X = CInt(strData(32))
+        gudtラジオボックス項目Data(intI).mintchkNm7_Y = CInt(strData(33))
+        gudtラジオボックス項目Data(intI).mstrchkNm7 = strData(34).Trim
 
 
-        gudtラジオボックス項目Data(i).mblnchkNm8Flag = CBool(strData(35))
-        gudtラジオボックス項目Data(i).mintchkNm8_X = CInt(strData(36))
-        gudtラジオボックス項目Data(i).mintchkNm8_Y = CInt(strData(37))
-        gudtラジオボックス項目Data(i).mstrchkNm8 = strData(38).Trim
+        gudtラジオボックス項目Data(intI).mblnchkNm8Flag = CBool(strData(35))
+        gudtラジオボックス項目Data(intI).mintchkNm8_X = CInt(strData(36))
+        gudtラジオボックス項目Data(intI).mintchkNm8_Y = CInt(strData(37))
+        gudtラジオボックス項目Data(intI).mstrchkNm8 = strData(38).Trim
 
 
     End Sub
