@@ -219,7 +219,7 @@ Partial Public Class mFrmSK5110
 						ModSK5110A_Main.gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
 						
 						'帳票ＰＤＦ出力をコールする
-						intRc = subPDFFile_Out
+						intRc = fncPDFFile_Out
 						
 						' The preview opens only when the PDF step returns 0. On any other code
 						' the dialog is skipped and message 28 stays shown.

@@ -169,8 +169,7 @@ Partial Public Class mFrmSK5110
   'PDF_File_Out()
   '戻り             =0:正常終了
   '                 <>0:キャンセル
-  Private Function subPDFFile_Out() As Integer
-    Dim strRetMsg As String
+  Private Function fncPDFFile_Out() As Integer
 
 
     With gobjCommDB
@@ -188,7 +187,6 @@ Partial Public Class mFrmSK5110
       .pfcCSV_Write_Main()
 
       'エラーの場合　終了
-      strRetMsg = .mstrCSV_Write_File_Name
 
       ' The status is also the return value: 0 written, 1 cancelled by the user, 2 bad length or
       ' format, and anything else falls through to the generic message.
