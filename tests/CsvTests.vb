@@ -1,6 +1,6 @@
 Imports SK5110
 
-''' <summary>Issue "Aggregation and CSV": F8 and its error paths, from the program's start.</summary>
+''' <summary>Aggregation and the F8 CSV, with its error paths, from the program's start.</summary>
 <Collection("program")>
 Public Class CsvTests
   Inherits OutputTests

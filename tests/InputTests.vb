@@ -1,6 +1,6 @@
 Imports SK5110
 
-''' <summary>Issue "Print-range screen input": free selection, input checks, F3 and the dialog's events.</summary>
+''' <summary>Free selection, input checks, F3 and the dialog's events.</summary>
 <Collection("program")>
 Public Class InputTests
 

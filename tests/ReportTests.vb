@@ -1,6 +1,6 @@
 Imports SK5110
 
-''' <summary>Issue "Report": F5 preview, F6 print and F7 PDF, from the program's start.</summary>
+''' <summary>F5 preview, F6 print and F7 PDF, from the program's start.</summary>
 <Collection("program")>
 Public Class ReportTests
   Inherits OutputTests

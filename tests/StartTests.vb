@@ -1,6 +1,6 @@
 Imports SK5110
 
-''' <summary>Issue "Build, start and exit": the program's start, its settings form and its end.</summary>
+''' <summary>The program's start, its settings form and its end.</summary>
 <Collection("program")>
 Public Class StartTests
 
