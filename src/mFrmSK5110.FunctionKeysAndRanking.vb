@@ -160,7 +160,7 @@ Partial Public Class mFrmSK5110
 					
 					If Fncデータ取得実行 = True Then
 						' gintPrintType is set before ShowDialog. The values 1, 2 and 3 mark the
-						' print, 規格変更 and PDF paths.
+						' preview, print and PDF paths.
 						ModSK5110A_Main.gintPrintType = 1
 						FRP.ShowDialog()
 						FRP = Nothing
